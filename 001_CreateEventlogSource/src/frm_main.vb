@@ -281,7 +281,7 @@ Public Class frm_main
                 nStep = 250
             Else
                 nStep = 260
-                clsReg.CreateValue(cls_ValraRex.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "open", sKeyValue)
+                clsReg.CreateValue(cls_ValraRex.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN", sKeyValue)
                 nStep = 270
             End If
             Return True
@@ -291,7 +291,7 @@ Public Class frm_main
     End Function
 
     Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
-        PictureBox1.Visible = fkt_addExcelAddin("", TextBox1.Text)
+        PictureBox1.Visible = Not fkt_addExcelAddin("", TextBox1.Text)
     End Sub
 
 #End Region
