@@ -23,6 +23,25 @@ Public Class EventlogCreatorTests
     End Sub
 
     <Test>
+    Public Sub SecurityButtons_EachClickWorksOnTheNamedFolder_NotOneNestedInTheLast()
+        Dim sDataFolder As String = "EventlogCreatorTest" & Guid.NewGuid().ToString("N")
+        Dim sFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), sDataFolder)
+        Try
+            Using f As New frm_main
+                f.Show()
+                f.txt_appdatafolder.Text = sDataFolder
+                f.Button2.PerformClick()
+                f.Button3.PerformClick()
+                f.Button2.PerformClick()
+            End Using
+            Assert.That(Directory.Exists(sFolder), [Is].True)
+            Assert.That(Directory.GetDirectories(sFolder), [Is].Empty)
+        Finally
+            If Directory.Exists(sFolder) Then Directory.Delete(sFolder, True)
+        End Try
+    End Sub
+
+    <Test>
     Public Sub ExcelAddin_TheFirstGoesToOpen_TheNextToOpen1()
         Dim sHome As String = Programs.NewFolder()
         Programs.Run(Exe, sHome, "/APPLICATION:AddinApp", "/EXCELADDINNAME:First.Connect")

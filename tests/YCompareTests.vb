@@ -39,6 +39,12 @@ Public Class YCompareTests
     End Sub
 
     <Test>
+    Public Sub IsValidIP_TakesAFirstPartFrom1_NotFrom0()
+        Assert.That(mod_function.IsValidIP("9.1.2.3"), [Is].True)
+        Assert.That(mod_function.IsValidIP("0.1.2.3"), [Is].False)
+    End Sub
+
+    <Test>
     Public Sub INIRead_FindsTheKeyInItsSection_ElseGivesTheDefault()
         Dim fu As New cls_FileUtilities
         Dim sIni As String = Path.Combine(Programs.NewFolder(), "test.ini")

@@ -50,7 +50,7 @@ Public Class frm_main
                             "<  Share Name: >" & gl_sShareName & "<", _
                             gl_sShareName)
 
-        Else
+        ElseIf gl_sShareFolderPath.Length > 0 Or gl_sShareName.Length > 0 Then
             WriteToEventLog("Share Folder Error: Check Parameter >" & gl_sShareFolderPath & _
                             "<  Share Name: >" & gl_sShareName & "<", _
                             gl_sShareName)
@@ -139,6 +139,8 @@ Public Class frm_main
 
         Catch ex As Exception
             Return False
+        Finally
+            objEventLog.Dispose()
         End Try
 
     End Function
@@ -152,11 +154,11 @@ Public Class frm_main
     End Sub
 
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
-        gl_sPathAllUserApplication = gl_sPathAllUserApplication.ToString & "\" & _
+        Dim sFolderName As String = gl_sPathAllUserApplication.ToString & "\" & _
             txt_appdatafolder.Text & "\"
 
         Dim bCheck As Boolean
-        bCheck = SetUserRights(gl_sPathAllUserApplication)
+        bCheck = SetUserRights(sFolderName)
         pic_securityerror.Visible = Not bCheck
 
     End Sub
@@ -185,7 +187,7 @@ Public Class frm_main
             diAcl.AddAccessRule(New System.Security.AccessControl.FileSystemAccessRule _
                 ("Everyone", System.Security.AccessControl.FileSystemRights.Modify, _
                 System.Security.AccessControl.InheritanceFlags.ContainerInherit Or _
-                System.Security.AccessControl.InheritanceFlags.ObjectInherit, System.Security.AccessControl.PropagationFlags.InheritOnly, _
+                System.Security.AccessControl.InheritanceFlags.ObjectInherit, System.Security.AccessControl.PropagationFlags.None, _
                 System.Security.AccessControl.AccessControlType.Allow))
 
             'Set the new access settings.
@@ -196,7 +198,7 @@ Public Class frm_main
             diAcl.AddAccessRule(New System.Security.AccessControl.FileSystemAccessRule _
                 ("Users", System.Security.AccessControl.FileSystemRights.Modify, _
                 System.Security.AccessControl.InheritanceFlags.ContainerInherit Or _
-                System.Security.AccessControl.InheritanceFlags.ObjectInherit, System.Security.AccessControl.PropagationFlags.InheritOnly, _
+                System.Security.AccessControl.InheritanceFlags.ObjectInherit, System.Security.AccessControl.PropagationFlags.None, _
                 System.Security.AccessControl.AccessControlType.Allow))
 
             'Set the new access settings.
@@ -224,7 +226,7 @@ Public Class frm_main
             Dim dSecurity As System.Security.AccessControl.DirectorySecurity = dInfo.GetAccessControl()
 
             ' Add the FileSystemAccessRule to the security settings. 
-            dSecurity.AddAccessRule(New System.Security.AccessControl.FileSystemAccessRule(Account, Rights, System.Security.AccessControl.InheritanceFlags.ContainerInherit Or System.Security.AccessControl.InheritanceFlags.ObjectInherit, System.Security.AccessControl.PropagationFlags.InheritOnly, ControlType))
+            dSecurity.AddAccessRule(New System.Security.AccessControl.FileSystemAccessRule(Account, Rights, System.Security.AccessControl.InheritanceFlags.ContainerInherit Or System.Security.AccessControl.InheritanceFlags.ObjectInherit, System.Security.AccessControl.PropagationFlags.None, ControlType))
             dSecurity.SetAccessRuleProtection(True, True)
             ' Set the new access settings.
             dInfo.SetAccessControl(dSecurity)
@@ -235,11 +237,11 @@ Public Class frm_main
     End Function
 
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
-        gl_sPathAllUserApplication = gl_sPathAllUserApplication.ToString & "\" & _
+        Dim sFolderName As String = gl_sPathAllUserApplication.ToString & "\" & _
             txt_appdatafolder.Text & "\"
 
         Dim bCheck As Boolean
-        bCheck = AddDirectorySecurity(gl_sPathAllUserApplication, "everyone", System.Security.AccessControl.FileSystemRights.Write, System.Security.AccessControl.AccessControlType.Allow)
+        bCheck = AddDirectorySecurity(sFolderName, "everyone", System.Security.AccessControl.FileSystemRights.Write, System.Security.AccessControl.AccessControlType.Allow)
         pic_securityerror.Visible = Not bCheck
 
     End Sub
@@ -271,6 +273,7 @@ Public Class frm_main
                         Else
                             nStep = 210
                             'Error by Creat-Value
+                            Return False
                         End If
                         nStep = 220
                         Exit For
@@ -278,10 +281,12 @@ Public Class frm_main
                         nStep = 240
                     End If
                 Next
+                'All numbered OPEN entries are taken
+                If nStep = 240 Then Return False
                 nStep = 250
             Else
                 nStep = 260
-                clsReg.CreateValue(cls_ValraRex.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN", sKeyValue)
+                If Not clsReg.CreateValue(cls_ValraRex.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN", sKeyValue) Then Return False
                 nStep = 270
             End If
             Return True
@@ -360,7 +365,7 @@ Public Class frm_main
                 .CreateNoWindow = True
                 .WindowStyle = ProcessWindowStyle.Hidden
             End With
-            System.Diagnostics.Process.Start(netInfo)
+            System.Diagnostics.Process.Start(netInfo).Dispose()
 
 
             Return True

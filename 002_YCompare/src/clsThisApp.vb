@@ -28,7 +28,7 @@ Public Class clsThisApp
                 mAppPath = .SetupInformation.ApplicationBase
             End With
 
-            mExeName = Dir(mAppPath)
+            mExeName = IO.Path.GetFileName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
             Dim nSplit = Split(mExeName, ".", Compare:=CompareMethod.Binary)
             ' Base name is the text before the first dot, e.g. "Report.exe" gives "Report".

@@ -250,7 +250,7 @@ Module mod_function
                         ' Check to see if the first number is invalid.
                         ' Check to see if any number is not between 0 and 255.
                         If iEndLoop = 0 Then
-                            If iIPpart < 10 Or iIPpart > 255 Then
+                            If iIPpart < 1 Or iIPpart > 255 Then
                                 bValid = False
                                 Exit For
                             End If
