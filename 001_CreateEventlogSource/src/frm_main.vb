@@ -10,7 +10,7 @@ Public Class frm_main
     Dim gl_sShareName As String = ""
 
 
-    Dim clsReg As New cls_ValraRex
+    Dim clsReg As New cls_Registry
 
     Private Sub frm_main_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Dim bCheck As Boolean = False
@@ -258,16 +258,16 @@ Public Class frm_main
             Dim sKeyValue As String = "/A """ & sEXCELADDINname & """"
             nStep = 160
 
-            If clsReg.QueryValue(cls_ValraRex.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN", "").Length > 0 Then
+            If clsReg.QueryValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN", "").Length > 0 Then
                 'Any number of OPEN entries can be stored in the registry
                 nStep = 170
                 Dim nCounter As Integer
                 For i = 1 To 100
                     nStep = 180
                     nCounter = i
-                    If clsReg.QueryValue(cls_ValraRex.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN" & nCounter.ToString, "").Length = 0 Then
+                    If clsReg.QueryValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN" & nCounter.ToString, "").Length = 0 Then
                         nStep = 190
-                        If clsReg.CreateValue(cls_ValraRex.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN" & nCounter.ToString, sKeyValue) = True Then
+                        If clsReg.CreateValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN" & nCounter.ToString, sKeyValue) = True Then
                             nStep = 200
                             'Success
                         Else
@@ -286,7 +286,7 @@ Public Class frm_main
                 nStep = 250
             Else
                 nStep = 260
-                If Not clsReg.CreateValue(cls_ValraRex.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN", sKeyValue) Then Return False
+                If Not clsReg.CreateValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN", sKeyValue) Then Return False
                 nStep = 270
             End If
             Return True

@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 ''' <summary>
 ''' Reads and writes string values in the registry, below one of the registry's root keys.
 ''' </summary>
-Public Class cls_ValraRex
+Public Class cls_Registry
 
     Public Enum ERegistryPossibleRoots
         HKEY_CURRENT_USER = RegistryHive.CurrentUser
