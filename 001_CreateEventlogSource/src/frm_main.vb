@@ -66,18 +66,12 @@ Public Class frm_main
     End Sub
     ''' <summary>Process the command line args</summary>
     Friend Function ProcessCommandArgs(cmdArgs As String()) As Boolean
-        Dim _catchedLine As Integer = 10
-
         Dim i As Integer = 0
-        _catchedLine = 20
         If IsNothing(cmdArgs) Then
-            _catchedLine = 30
 
             Return False
         Else
-            _catchedLine = 50
             Try
-                _catchedLine = 60
                 For i = 0 To UBound(cmdArgs)
 
 
@@ -105,14 +99,11 @@ Public Class frm_main
 
 
                     End Select
-                    _catchedLine = 110
 
 
                 Next
-                _catchedLine = 120
                 Return True
             Catch ex As Exception
-                _catchedLine = 150
                 Return False
 
             End Try
@@ -261,13 +252,11 @@ Public Class frm_main
             If clsReg.QueryValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN", "").Length > 0 Then
                 'Any number of OPEN entries can be stored in the registry
                 nStep = 170
-                Dim nCounter As Integer
                 For i = 1 To 100
                     nStep = 180
-                    nCounter = i
-                    If clsReg.QueryValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN" & nCounter.ToString, "").Length = 0 Then
+                    If clsReg.QueryValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN" & i.ToString, "").Length = 0 Then
                         nStep = 190
-                        If clsReg.CreateValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN" & nCounter.ToString, sKeyValue) = True Then
+                        If clsReg.CreateValue(cls_Registry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sSubKey, "OPEN" & i.ToString, sKeyValue) = True Then
                             nStep = 200
                             'Success
                         Else
@@ -307,7 +296,6 @@ Public Class frm_main
         Try
 
             If sFolderPath.Length <= 3 Or sShareName.Length <= 1 Then Return False
-            Dim ssh As New SharedFolder
             Dim SharePermissions As New List(Of SharePermissionEntry)
             Dim SE As New SharePermissionEntry()
             Dim netstatus As SharedFolder.NET_API_STATUS

@@ -17,12 +17,6 @@ Public Class clsThisApp
 
     Sub New()
 
-        Dim MajorNumber As Integer
-        Dim MinorNumber As Integer
-        Dim BuildNumber As Integer
-        Dim RevisionNumber As Integer
-        Dim tmpString As String
-
         Try
             With AppDomain.CurrentDomain
                 mAppPath = .SetupInformation.ApplicationBase
@@ -36,15 +30,8 @@ Public Class clsThisApp
 
             mLocalPCName = System.Environment.MachineName
 
-            MajorNumber = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Major
-            MinorNumber = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Minor
-            BuildNumber = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Build
-            RevisionNumber = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Revision
-            tmpString = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString
-
-            mExeVersion = tmpString
+            mExeVersion = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString
         Catch
-            Dim sProcedure As String = "ClsThisApp.New()"
             dy_sErrorMessage = Err.Number & " - " & Err.Source & " - " & Err.Description
         End Try
 

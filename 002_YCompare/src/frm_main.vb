@@ -11,7 +11,6 @@ Public Class frm_main
             path = path64
         End If
 
-        Dim ExcelWorkingfile As String = "Excel"
         Call OpenDocument(path)
 
 
@@ -29,7 +28,6 @@ Public Class frm_main
         End If
 
 
-        Dim ExcelWorkingfile As String = "Excel"
         Call OpenDocument(path)
 
 
