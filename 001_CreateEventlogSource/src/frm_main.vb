@@ -309,7 +309,7 @@ Public Class frm_main
             netstatus = SharedFolder.ShareExistingFolder(sShareName, sShareName, sFolderPath, SharePermissions, Nothing)
 
 
-            If netstatus > 0 Then
+            If netstatus <> SharedFolder.NET_API_STATUS.NERR_Success Then
                 Return False
             End If
 

@@ -197,10 +197,10 @@ Module mod_function
             ' Schreiben der Fehlermeldung in das Ereignisprotokoll:
             ' EventLogEntryType.Information, EventLogEntryType.Warning, EventLogEntryType.Error
             Select Case gl_iEventlogRate
-                Case 2, 9
+                Case EventPriority.Events2OPC, EventPriority.Events9All
                     EventLog.WriteEntry(dyeSource, dy_sLogMessage, dy_vEventLogEntryType)
                 ' Rate 3 writes only entries whose priority equals 3.
-                Case 3                                      ' log on Events
+                Case EventPriority.Events3Redundance        ' log on Events
                     If gl_iEventlogRate = dy_iPriority Then
                         EventLog.WriteEntry(dyeSource, dy_sLogMessage, dy_vEventLogEntryType)
                     End If
