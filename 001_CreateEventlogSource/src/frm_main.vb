@@ -27,7 +27,7 @@ Public Class frm_main
         gl_sPathAllUserApplication = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData)
 
         For Each f As String In gl_commandAppDataFolder
-            Dim sFolderName = gl_sPathAllUserApplication.ToString & "\" & f & "\"
+            Dim sFolderName = gl_sPathAllUserApplication & "\" & f & "\"
             If SetUserRights(sFolderName) = True Then
                 WriteToEventLog("Set User Right to: " & sFolderName, f)
             Else
@@ -145,7 +145,7 @@ Public Class frm_main
     End Sub
 
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
-        Dim sFolderName As String = gl_sPathAllUserApplication.ToString & "\" & _
+        Dim sFolderName As String = gl_sPathAllUserApplication & "\" & _
             txt_appdatafolder.Text & "\"
 
         Dim bCheck As Boolean
@@ -228,7 +228,7 @@ Public Class frm_main
     End Function
 
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
-        Dim sFolderName As String = gl_sPathAllUserApplication.ToString & "\" & _
+        Dim sFolderName As String = gl_sPathAllUserApplication & "\" & _
             txt_appdatafolder.Text & "\"
 
         Dim bCheck As Boolean

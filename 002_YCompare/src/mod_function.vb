@@ -45,7 +45,7 @@ Module mod_function
             gl_sPathAllUserApplication = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData)
 100:
             ' Keeps a trailing backslash, because later paths append file names directly to it.
-            gl_sPathAllUserApplication = gl_sPathAllUserApplication.ToString & "\" & gl_sAppExename & "\"
+            gl_sPathAllUserApplication = gl_sPathAllUserApplication & "\" & gl_sAppExename & "\"
 110:
             If Not System.IO.Directory.Exists(gl_sPathAllUserApplication) = True Then
 120:
@@ -235,7 +235,7 @@ Module mod_function
         Try
             bValid = False
             If Len(sIP) > 0 Then
-                sPart = sIP.Split(Convert.ToChar("."))
+                sPart = sIP.Split("."c)
                 If sPart.Length = 4 Then
                     bValid = True
                     For iEndLoop = 0 To 3
